@@ -25,14 +25,14 @@ Public Class FormTests
     Directory.CreateDirectory(Path.Combine(strRoot, "EF", "Cycles"))
 
     Dim frm As frmMain = OpenForm(strRoot)
-    Dim lblJob As Control() = Labels(frm, "lblJob")
+    Dim lblJob As Control() = FormArray(frm, "lblJob")
     Assert.Equal(strLines, Shown(frm, "lblTrackerLine"))
     Assert.Equal({" 43", " 7", " 315", " 88", ""}, Shown(frm, "lblCycles"))
     Assert.Equal("AB-1 Paint Line" & vbLf & "  Widget", lblJob(0).Text)
     Assert.Equal({Color.Green, Color.LightGray}, {lblJob(0).BackColor, lblJob(0).ForeColor})
     Assert.Equal({Color.Yellow, Color.Black}, {lblJob(1).BackColor, lblJob(1).ForeColor})
     Assert.Equal(" ", lblJob(4).Text)
-    Assert.Equal(Labels(frm, "Elements")(4).BackColor, lblJob(4).BackColor)
+    Assert.Equal(FormArray(frm, "Elements")(4).BackColor, lblJob(4).BackColor)
 
     File.WriteAllText(strNewest, File.ReadAllText(strNewest).Replace("AB-1 Cycles: 43.", "AB-1 Cycles: 44."))
     Assert.True(Pump(Function() Shown(frm, "lblCycles")(0) = " 44", 3))
@@ -72,7 +72,7 @@ Public Class FormTests
   <Fact>
   Public Sub FieldShowsNameAndValueOnEachJob()
     Dim frm As frmMain = OpenForm(NewRoot())
-    Dim lblField As Control() = Labels(frm, "lblField")
+    Dim lblField As Control() = FormArray(frm, "lblField")
     ' Only the first group's fields are offered.
     Assert.Equal({"", "Part", "Quantity"}, frm.cmbField.Items.Cast(Of String)())
 
@@ -87,7 +87,7 @@ Public Class FormTests
   <Fact>
   Public Sub JobDetailsOpenOnTheJobAndCloseOnTheText()
     Dim frm As frmMain = OpenForm(NewRoot())
-    Dim lblJob As Control() = Labels(frm, "lblJob")
+    Dim lblJob As Control() = FormArray(frm, "lblJob")
 
     Raise(lblJob(4), "OnClick", EventArgs.Empty)
     Assert.False(frm.pnlJobDetails.Visible)
@@ -121,19 +121,19 @@ Public Class FormTests
   <Fact>
   Public Sub ScoreboardIsOfferedWhenMaximisedAndLeftOnRestore()
     Dim frm As frmMain = OpenForm(NewRoot())
-    Dim pnlScoreboard As Control() = Labels(frm, "ScoreboardElements")
+    Dim pnlScoreboard As Control() = FormArray(frm, "ScoreboardElements")
     Assert.False(frm.btnView.Visible)
 
     ReportWindowState(frm, FormWindowState.Maximized)
     Assert.True(Pump(Function() frm.btnView.Visible, 3))
     frm.btnView.PerformClick()
-    Assert.True(Pump(Function() pnlScoreboard(0).Visible And Not Labels(frm, "Elements")(0).Visible, 3))
+    Assert.True(Pump(Function() pnlScoreboard(0).Visible And Not FormArray(frm, "Elements")(0).Visible, 3))
     Assert.Equal("Switch to normal view", frm.btnView.Text)
-    Assert.Equal("Paint Line", Labels(frm, "lblScoreboardTrackerLine")(0).Text)
-    Assert.Equal(Color.Lime, Labels(frm, "lblScoreboardIndicator")(0).BackColor)
+    Assert.Equal("Paint Line", FormArray(frm, "lblScoreboardTrackerLine")(0).Text)
+    Assert.Equal(Color.Lime, FormArray(frm, "lblScoreboardIndicator")(0).BackColor)
 
     ReportWindowState(frm, FormWindowState.Normal)
-    Assert.True(Pump(Function() Labels(frm, "Elements")(0).Visible And Not pnlScoreboard(0).Visible, 5))
+    Assert.True(Pump(Function() FormArray(frm, "Elements")(0).Visible And Not pnlScoreboard(0).Visible, 5))
     Assert.Equal("Switch to scoreboard view", frm.btnView.Text)
     Shut(frm)
   End Sub

@@ -39,7 +39,7 @@ Friend Module Helpers
     strCurrentDirectory = strRoot & "\"
     Dim frm As New frmMain
     frm.Show()
-    Pump(Function() Labels(frm, "lblJob").Length > 0, 5)
+    Pump(Function() FormArray(frm, "lblJob").Length > 0, 5)
     Return frm
   End Function
 
@@ -76,7 +76,10 @@ Friend Module Helpers
     hwnd.GetType().GetField("cached_window_state", BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(hwnd, state)
   End Sub
 
-  Public Function Labels(ByVal frm As frmMain, ByVal strName As String) As Control()
+  ''' <summary>
+  ''' One of the form's private arrays of element panels or labels.
+  ''' </summary>
+  Public Function FormArray(ByVal frm As frmMain, ByVal strName As String) As Control()
     Return GetType(frmMain).GetField(strName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)
   End Function
 
@@ -84,8 +87,8 @@ Friend Module Helpers
   ''' The shown elements' texts of one label kind, in element order.
   ''' </summary>
   Public Function Shown(ByVal frm As frmMain, ByVal strName As String) As String()
-    Dim pnlElements As Control() = Labels(frm, "Elements")
-    Return Labels(frm, strName).Where(Function(lbl, idx) pnlElements(idx).Visible).Select(Function(lbl) lbl.Text).ToArray()
+    Dim pnlElements As Control() = FormArray(frm, "Elements")
+    Return FormArray(frm, strName).Where(Function(lbl, idx) pnlElements(idx).Visible).Select(Function(lbl) lbl.Text).ToArray()
   End Function
 
   ''' <summary>
