@@ -304,14 +304,15 @@ Public Class frmMain
                 intSeconds = Trim(cmbAutoScroll.Text.Replace(" secs", ""))
 
                 If DateDiff(DateInterval.Second, dteAutoScroll, Now) >= CInt(intSeconds) Then
-                    ' Any hidden element ends this tick, so auto-scroll moves only while every
-                    ' created element is visible. In that case i equals Count and is stepped back
-                    ' to the last element.
+                    ' The visible elements run from index 0, so i stops at the first hidden one, or
+                    ' at Count, and is stepped back to the last visible element. With none visible
+                    ' there is nothing to scroll.
                     For i = 0 To Elements.Count - 1
-                        If Elements(i).Visible = False Then Exit Sub
+                        If Elements(i).Visible = False Then Exit For
                     Next
 
-                    If i = Elements.Count Then i -= 1
+                    If i = 0 Then Exit Sub
+                    i -= 1
 
                     ' Each step shifts one element width (425) to the left until the last
                     ' element's right edge is in view, then jumps back to the start.
@@ -798,14 +799,14 @@ Public Class frmMain
                             With lblScoreboardTrackerLine(intElement)
                                 .Height = intElementHeight * 0.6 - 3
                                 .Width = intElementWidth - 3
-                                .Font = New Font(.Font.FontFamily, intFontSizeScoreboard, FontStyle.Regular)
+                                .Font = New Font(.Font.FontFamily, intFontSizeScoreboard, FontStyle.Regular, GraphicsUnit.Pixel)
                             End With
 
                             With lblScoreboardJob(intElement)
                                 .Top = intElementHeight * 0.6 - 3
                                 .Height = intElementHeight * 0.4
                                 .Width = intElementWidth - 3
-                                .Font = New Font(.Font.FontFamily, intFontSizeNormal, FontStyle.Regular)
+                                .Font = New Font(.Font.FontFamily, intFontSizeNormal, FontStyle.Regular, GraphicsUnit.Pixel)
                             End With
 
                             With lblScoreboardIndicator(intElement)
@@ -815,8 +816,8 @@ Public Class frmMain
                                 .Width = intElementWidth * 0.02
                                 .BringToFront()
                                 ' Lines without a job (job text a single space) hide their
-                                ' indicator.
-                                If lblScoreboardJob(intElement).Text = " " Then .Visible = False
+                                ' indicator; the others show it.
+                                .Visible = lblScoreboardJob(intElement).Text <> " "
                             End With
                         End If
                     End With

@@ -237,7 +237,7 @@ Module mdlTrackerData
     ' Returns       : True = success, else False
     ' ====================================================================
     Dim intRetry As Integer = 0
-    Dim tsr As System.IO.StreamReader
+    Dim tsr As System.IO.StreamReader = Nothing
     Dim strTempBlock As String
     Dim lngLength As Long
     Dim rChars() As Char
@@ -271,8 +271,9 @@ Module mdlTrackerData
         End With
 
       Catch ex As Exception
-        ' Any exception restarts the whole read from a new StreamReader; the third failure ends
-        ' the loop, so there are at most three attempts.
+        ' Any exception closes the reader and restarts the whole read from a new StreamReader; the
+        ' third failure ends the loop, so there are at most three attempts.
+        If tsr IsNot Nothing Then tsr.Close()
         intRetry += 1
         If intRetry = 3 Then
           strError = "mdlTrackerData.ReadBlock called from " & strCalledFrom & ": " & vbCrLf & ex.Message & vbCrLf & strError
@@ -324,10 +325,10 @@ Module mdlTrackerData
               Fields.dteUTCTimestamp = strElement
               Fields.dteLocal = Fields.dteUTCTimestamp.ToLocalTime
               If Not ConvertDateToSeconds("mdlTrackerData.RecordToFields", Fields.dteLocal, Fields.dblLocal) Then
-                Exit For
+                Return False
               End If
               If Not ConvertDateToTimestamp("mdlTrackerData.RecordToFields", Fields.dteLocal, Fields.strLocal) Then
-                Exit For
+                Return False
               End If
             Case 4  ' Time in seconds between line cycles
               Fields.dblCycleInSecs = strElement

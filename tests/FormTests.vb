@@ -115,13 +115,21 @@ Public Class FormTests
     Assert.True(Pump(Function() frm.pnlElements.Left = -425, 8))
     Assert.True((Now - dteChosen).TotalSeconds >= 4)
     Assert.True(Pump(Function() frm.pnlElements.Left = 0, 8))
+
+    ' With elements hidden by a filter it goes on: three elements overflow a view 580 wide.
+    frm.ClientSize = New Size(600, 360)
+    frm.txtSearchKey.Text = "AB"
+    Raise(frm.txtSearchKey, "OnKeyPress", New KeyPressEventArgs(ChrW(Keys.Enter)))
+    Assert.True(Pump(Function() frm.pnlElements.Left = -425, 8))
     Shut(frm)
   End Sub
 
   <Fact>
   Public Sub ScoreboardIsOfferedWhenMaximisedAndLeftOnRestore()
-    Dim frm As frmMain = OpenForm(NewRoot())
+    Dim strRoot As String = NewRoot()
+    Dim frm As frmMain = OpenForm(strRoot)
     Dim pnlScoreboard As Control() = FormArray(frm, "ScoreboardElements")
+    Dim lblIndicator As Control() = FormArray(frm, "lblScoreboardIndicator")
     Assert.False(frm.btnView.Visible)
 
     ReportWindowState(frm, FormWindowState.Maximized)
@@ -129,8 +137,18 @@ Public Class FormTests
     frm.btnView.PerformClick()
     Assert.True(Pump(Function() pnlScoreboard(0).Visible And Not FormArray(frm, "Elements")(0).Visible, 3))
     Assert.Equal("Switch to normal view", frm.btnView.Text)
-    Assert.Equal("Paint Line", FormArray(frm, "lblScoreboardTrackerLine")(0).Text)
-    Assert.Equal(Color.Lime, FormArray(frm, "lblScoreboardIndicator")(0).BackColor)
+    Dim lblLine As Control = FormArray(frm, "lblScoreboardTrackerLine")(0)
+    Assert.Equal("Paint Line", lblLine.Text)
+    Assert.Equal(Color.Lime, lblIndicator(0).BackColor)
+    ' The text is drawn at the pixel size it was measured at.
+    Assert.Equal(New Font(lblLine.Font.FontFamily, CSng((pnlScoreboard(0).Height * 0.6) \ 2), GraphicsUnit.Pixel).Height, lblLine.Font.Height)
+
+    ' The line without a job hides its indicator; the element shows one again once its line has a job.
+    Assert.False(lblIndicator(4).Visible)
+    Dim strFile As String = Path.Combine(strRoot, "AB", "Shared Files", "Processor 1.txt")
+    File.WriteAllText(strFile, File.ReadAllText(strFile).Replace("*****", "AB-3\Job 1003 [Group D] Shelf" & vbTab & "AB-3" & vbTab & _
+                                                                  "COLOR_Purple" & vbTab & "COLOR_Red" & vbCrLf & "*****"))
+    Assert.True(Pump(Function() lblIndicator(4).Visible, 3))
 
     ReportWindowState(frm, FormWindowState.Normal)
     Assert.True(Pump(Function() FormArray(frm, "Elements")(0).Visible And Not pnlScoreboard(0).Visible, 5))
