@@ -910,7 +910,8 @@ Public Class frmMain
             End If
 
             ' Replaces each tracker line name with its common names entry in the status, jobs and
-            ' states. That entry starts with the name and runs to the next tab.
+            ' states. That entry starts with the name and runs to the next tab. Only whole names
+            ' are replaced, so "AB-1" is not replaced inside "AB-10".
             For Each strFile In strTrackerLines.Split(vbTab)
                 If strFile <> "" Then
                     intPosition = InStr(strCommonNames, strFile)
@@ -918,9 +919,12 @@ Public Class frmMain
                     If intPosition Then
                         strDirectory = strCommonNames.Substring(intPosition - 1, InStr(intPosition + 1, strCommonNames, vbTab) - intPosition)
 
-                        strLineStatus = strLineStatus.Replace(strFile, strDirectory)
-                        strJobs = strJobs.Replace(strFile, strDirectory)
-                        strTrackerStates = strTrackerStates.Replace(strFile, strDirectory)
+                        strFilePart = "(?<!\w)" & Regex.Escape(strFile) & "(?!\w)"
+                        strDirectory = strDirectory.Replace("$", "$$")
+
+                        strLineStatus = Regex.Replace(strLineStatus, strFilePart, strDirectory)
+                        strJobs = Regex.Replace(strJobs, strFilePart, strDirectory)
+                        strTrackerStates = Regex.Replace(strTrackerStates, strFilePart, strDirectory)
                     End If
                 End If
             Next

@@ -36,6 +36,13 @@ Public Class FormTests
 
     File.WriteAllText(strNewest, File.ReadAllText(strNewest).Replace("AB-1 Cycles: 43.", "AB-1 Cycles: 44."))
     Assert.True(Pump(Function() Shown(frm, "lblCycles")(0) = " 44", 3))
+
+    ' A line whose name starts with another line's name keeps its own common name and cycles.
+    WriteProcessor(strNewest, "AB-1" & vbTab & "AB-10" & vbTab, "AB-1 Paint Line" & vbTab & "AB-10 Wash" & vbTab, _
+                   "AB-1 Cycles: 43." & vbTab & "AB-10 Cycles: 9." & vbTab, _
+                   "AB-10\Job 1010 [Group D] Tray" & vbTab & "AB-10" & vbTab & "COLOR_Red" & vbTab & "COLOR_Lime" & vbCrLf, "")
+    Assert.True(Pump(Function() Shown(frm, "lblTrackerLine")(0) = "AB-10 Wash", 3))
+    Assert.Equal(" 9", Shown(frm, "lblCycles")(0))
     Shut(frm)
   End Sub
 
