@@ -291,7 +291,7 @@ Public Class frmMain
     Private Sub tmrScroll_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrScroll.Tick
         Dim i As Integer
 
-        Dim intSeconds As String = ""
+        Dim strSeconds As String = ""
 
         Try
             If cmbAutoScroll.Text = "" Then
@@ -301,9 +301,9 @@ Public Class frmMain
                 Exit Sub
             Else
                 ' Example: "  5 secs" becomes "5".
-                intSeconds = Trim(cmbAutoScroll.Text.Replace(" secs", ""))
+                strSeconds = Trim(cmbAutoScroll.Text.Replace(" secs", ""))
 
-                If DateDiff(DateInterval.Second, dteAutoScroll, Now) >= CInt(intSeconds) Then
+                If DateDiff(DateInterval.Second, dteAutoScroll, Now) >= CInt(strSeconds) Then
                     ' The visible elements run from index 0, so i stops at the first hidden one, or
                     ' at Count, and is stepped back to the last visible element. With none visible
                     ' there is nothing to scroll.
@@ -854,9 +854,9 @@ Public Class frmMain
 
         Try
             If GetAllTrackerUnits("frmMain.ReadSharedFiles", strCurrentDirectory) = True Then
-                For Each strTrackerLine As String In strAllUnits.Split(vbTab)
-                    If strTrackerLine <> "" Then
-                        strDirectory = strCurrentDirectory & strTrackerLine & "\Shared Files\"
+                For Each strTrackerUnit As String In strAllUnits.Split(vbTab)
+                    If strTrackerUnit <> "" Then
+                        strDirectory = strCurrentDirectory & strTrackerUnit & "\Shared Files\"
 
                         If IO.Directory.Exists(strDirectory) Then
                             If Not GetFilesWithSearch("frmMain.ReadSharedFiles", strDirectory, "Processor *", strDirectory) Then
@@ -871,7 +871,7 @@ Public Class frmMain
                                 ' Only the first file in the sorted tab list is read.
                                 strDirectory = strDirectory.Substring(0, InStr(strDirectory, vbTab) - 1)
 
-                                If ReadFile("frmMain.ReadSharedFiles", strCurrentDirectory & strTrackerLine & "\Shared Files\" & strDirectory, strDirectory) Then
+                                If ReadFile("frmMain.ReadSharedFiles", strCurrentDirectory & strTrackerUnit & "\Shared Files\" & strDirectory, strDirectory) Then
                                     strFilePart = strDirectory.Substring(0, strDirectory.IndexOf(vbCrLf))
                                     ' The next section starts four characters past the end of this
                                     ' one: the CRLF and two more characters.
@@ -903,7 +903,7 @@ Public Class frmMain
                             End If
                         End If
 
-                        GetFiles("frmMain.ReadSharedFiles", strCurrentDirectory & strTrackerLine & "\States\", strTrackerStates)
+                        GetFiles("frmMain.ReadSharedFiles", strCurrentDirectory & strTrackerUnit & "\States\", strTrackerStates)
                         strTrackerStates = strTrackerStates.Replace("Tracker States ", "")
                     End If
                 Next
