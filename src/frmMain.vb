@@ -89,7 +89,7 @@ Public Class frmMain
 
             If IO.File.Exists(strCurrentDirectory & "Demo.txt") Then txtSearchKey.Text = "Group"
             ' The Tag holds the applied filter. Typed text applies only when Enter is pressed.
-            CType(txtSearchKey, Control).Tag = txtSearchKey.Text
+            txtSearchKey.Tag = txtSearchKey.Text
 
             ' The form is shown and painted before the first read.
             Show()
@@ -135,7 +135,7 @@ Public Class frmMain
 
     Private Sub txtSearchKey_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSearchKey.KeyPress
         If e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Enter) Then
-            CType(txtSearchKey, Control).Tag = txtSearchKey.Text
+            txtSearchKey.Tag = txtSearchKey.Text
             e.Handled = True
 
             UpdateDisplay(MODULENAME & ".txtSearchKey_KeyPress")
@@ -350,7 +350,7 @@ Public Class frmMain
 
             ' Each jobs record starts with the tracker line key, up to and including its first
             ' backslash. Only the first record per line is used to collect field names.
-            For Each strTempFile In strJobs.Split(Chr(13))
+            For Each strTempFile In strJobs.Split(vbCr)
                 If strTempFile <> "" Then
                     strTrackerLine = strTempFile.Substring(0, InStr(strTempFile, "\"))
                     If strTrackerLine <> "" Then
@@ -410,7 +410,7 @@ Public Class frmMain
 
             ' The split array is built once, so strTempFile can be reused as scratch inside this
             ' loop without changing which lines are visited.
-            For Each strLine In strTempFile.Split(Chr(13))
+            For Each strLine In strTempFile.Split(vbCr)
                 If strLine <> "" Then
                     If strLine.StartsWith(vbTab) Then strLine = strLine.Substring(1, strLine.Length - 1)
 
@@ -423,7 +423,7 @@ Public Class frmMain
                     ' The filter is the applied value kept in the Tag, not the text being typed.
                     ' An empty filter matches every line, since every string contains the empty
                     ' string. A line also matches when it holds "COLOR_" followed by the filter.
-                    If strTracker.ToUpper.Contains(CType(txtSearchKey, Control).Tag.ToUpper) Or strLine.ToUpper.Contains("COLOR_" & CType(txtSearchKey, Control).Tag.ToUpper) Then
+                    If strTracker.ToUpper.Contains(txtSearchKey.Tag.ToUpper) Or strLine.ToUpper.Contains("COLOR_" & txtSearchKey.Tag.ToUpper) Then
                         intElement = intElement + 1
 
                         ' Elements are created on demand and reused by index. They are never
@@ -1187,7 +1187,7 @@ Public Class frmMain
 
         With txtJobDetails
             strText = strJobs
-            intPosition = InStr(strText, CType(txtJobDetails, Control).Tag)
+            intPosition = InStr(strText, txtJobDetails.Tag)
 
             If intPosition Then
                 strText = strText.Substring(intPosition - 1, strText.Length - intPosition - 1)
