@@ -111,9 +111,7 @@ Public Class frmMain
     ''' Removes the in-use file, then ends the process.
     ''' </summary>
     Private Sub frmMain_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        Dim strCalledFrom As String = MODULENAME & ".frmMain_FormClosing"
-
-        InUseFileDelete(strCalledFrom)
+        InUseFileDelete(MODULENAME & ".frmMain_FormClosing")
 
         Dispose()
         Close()
@@ -166,10 +164,8 @@ Public Class frmMain
 
     Friend Sub lblJob_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim intElement As Integer
-        Dim strTrackerLine As String
 
         Try
-            strTrackerLine = ""
             ' Label names are the element index. With no space in the name InStr gives 0 and the
             ' whole name is taken.
             intElement = sender.name.Substring(InStr(sender.name, " "), sender.name.Length - InStr(sender.name, " "))
@@ -232,8 +228,7 @@ Public Class frmMain
                 If lblError.Visible = True Then
                     ' An error text containing "ABORT:" closes the program once it has been shown.
                     If lblError.Text.Contains("ABORT:") Then
-                        Dim strCalledFrom As String = MODULENAME & ".tmrError_Tick"
-                        InUseFileDelete(strCalledFrom)
+                        InUseFileDelete(MODULENAME & ".tmrError_Tick")
 
                         Dispose()
                         Close()
@@ -263,8 +258,7 @@ Public Class frmMain
             ' The presence of this file ends the program within half a second, after the in-use
             ' file is removed.
             If IO.File.Exists(strCurrentDirectory & "Everyone Off.txt") Then
-                Dim strCalledFrom As String = MODULENAME & ".tmrClock_Tick"
-                InUseFileDelete(strCalledFrom)
+                InUseFileDelete(MODULENAME & ".tmrClock_Tick")
 
                 Dispose()
                 Close()
@@ -280,9 +274,8 @@ Public Class frmMain
     End Sub
 
     Private Sub tmrInUse_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrInUse.Tick
-        Dim strCalledFrom As String = MODULENAME & ".tmrInUse_Tick"
         ' The in-use file is recreated every second.
-        InUseFileCreate(strCalledFrom)
+        InUseFileCreate(MODULENAME & ".tmrInUse_Tick")
 
         ' This checks "EveryoneOff.txt" without a space. tmrClock_Tick checks the spaced name.
         If IO.File.Exists(strCurrentDirectory & "EveryoneOff.txt") Then Close()
@@ -591,7 +584,7 @@ Public Class frmMain
         Static intWidth As Integer = Me.Width
         Static intHeight As Integer = Me.Height
         Static strWindowState As FormWindowState
-        Dim intTotalPixels As Integer, intFontSizeNormal As Integer, intFontSizeScoreboard As Integer, intVisibleElements As Integer
+        Dim intFontSizeNormal As Integer, intFontSizeScoreboard As Integer, intVisibleElements As Integer
         Dim intRemainingPixels As Integer, intElementWidth As Integer = 425, intElementHeight As Integer = 80
         Dim intColumns As Integer, intRows As Integer
         Dim intElementTop As Integer
@@ -736,8 +729,6 @@ Public Class frmMain
                     intElementWidth = pnlView.Width \ intRows
 
                     intRemainingPixels = pnlView.Height Mod intColumns
-                    intTotalPixels = intElementHeight * intColumns
-                    intTotalPixels = intElementWidth * intRows
 
                     With lblFontSizing
                         .AutoSize = False

@@ -294,7 +294,6 @@ Module mdlTrackerData
     ' Returns       : True = success, else False
     ' ====================================================================
     Dim intField As Integer = 0
-    Dim strField As String = Nothing
     Dim strElements As String()
     Dim strElement As String
 
