@@ -709,26 +709,26 @@ Public Class frmMain
                     If ScoreboardElements(intElement).Visible = False Then Exit For
                 Next
 
-                ' Tries stacking 1, 2, ... elements per column (intColumns) with intRows side by
+                ' Tries stacking 1, 2, ... elements per column (intRows) with intColumns side by
                 ' side. It keeps the first layout in which both the longest line and the longest
                 ' job fit the width, else the last try, which is one column. Example: 6 elements
                 ' in a 600 x 400 pnlView give 100 x 400 for one per column and 200 x 200 for two.
                 ' With no visible elements the loop does not run and the 425 x 80 default stays.
-                For intColumns = 1 To intElement
-                    intRows = intElement \ intColumns
-                    ' intRows is the ceiling of elements over intColumns. Example: 5 elements with
+                For intRows = 1 To intElement
+                    intColumns = intElement \ intRows
+                    ' intColumns is the ceiling of elements over intRows. Example: 5 elements with
                     ' 2 per column give 3.
-                    If ((intColumns * intRows) Mod intElement) > 0 Then intRows = intRows + 1
+                    If ((intRows * intColumns) Mod intElement) > 0 Then intColumns = intColumns + 1
                     ' A zero client height ends the layout here, with bolBusy cleared.
                     If ClientSize.Height = 0 Then
                         bolBusy = False
                         Exit Sub
                     End If
 
-                    intElementHeight = pnlView.Height \ intColumns
-                    intElementWidth = pnlView.Width \ intRows
+                    intElementHeight = pnlView.Height \ intRows
+                    intElementWidth = pnlView.Width \ intColumns
 
-                    intRemainingPixels = pnlView.Height Mod intColumns
+                    intRemainingPixels = pnlView.Height Mod intRows
 
                     With lblFontSizing
                         .AutoSize = False
@@ -760,7 +760,7 @@ Public Class frmMain
 
                 intScoreboardElementLeft = -intElementWidth
                 intScoreboardElementTop = pnlView.Height
-                ' The remainder pixels of pnlView.Height \ intColumns become one-pixel gaps
+                ' The remainder pixels of pnlView.Height \ intRows become one-pixel gaps
                 ' between elements, counted again for each column. Example: 403 high with 4 per
                 ' column gives height 100 and tops 0, 101, 202 and 303.
                 intVisibleElements = intRemainingPixels
