@@ -584,7 +584,7 @@ Public Class frmMain
         Static intWidth As Integer = Me.Width
         Static intHeight As Integer = Me.Height
         Static strWindowState As FormWindowState
-        Dim intFontSizeNormal As Integer, intFontSizeScoreboard As Integer, intVisibleElements As Integer
+        Dim intFontSizeJob As Integer, intFontSizeTrackerLine As Integer, intGapPixels As Integer
         Dim intRemainingPixels As Integer, intElementWidth As Integer = 425, intElementHeight As Integer = 80
         Dim intColumns As Integer, intRows As Integer
         Dim intElementTop As Integer
@@ -738,7 +738,7 @@ Public Class frmMain
                         .Text = strLongestLine
                         .Font = New System.Drawing.Font(.Font.FontFamily, (intElementHeight * 0.6) \ 2, .Font.Style, GraphicsUnit.Pixel)
 
-                        intFontSizeScoreboard = .Font.Size
+                        intFontSizeTrackerLine = .Font.Size
                         .AutoSize = True
 
                         intTrackerLineWidth = .Width
@@ -748,7 +748,7 @@ Public Class frmMain
                         .Text = strLongestJob
                         .Font = New Font(.Font.FontFamily, (intElementHeight * 0.4) \ 2, .Font.Style, GraphicsUnit.Pixel)
 
-                        intFontSizeNormal = .Font.Size
+                        intFontSizeJob = .Font.Size
                         .AutoSize = True
 
                         intJobWidth = .Width
@@ -763,7 +763,7 @@ Public Class frmMain
                 ' The remainder pixels of pnlView.Height \ intRows become one-pixel gaps
                 ' between elements, counted again for each column. Example: 403 high with 4 per
                 ' column gives height 100 and tops 0, 101, 202 and 303.
-                intVisibleElements = intRemainingPixels
+                intGapPixels = intRemainingPixels
 
                 For intElement = 0 To ScoreboardElements.Count - 1
                     With ScoreboardElements(intElement)
@@ -771,15 +771,15 @@ Public Class frmMain
                         .Height = intElementHeight
 
                         If .Visible Then
-                            If Not intVisibleElements = 0 Then
+                            If Not intGapPixels = 0 Then
                                 intScoreboardElementTop = intScoreboardElementTop + 1
-                                intVisibleElements = intVisibleElements - 1
+                                intGapPixels = intGapPixels - 1
                             End If
 
                             If intScoreboardElementTop + .Height + .Height > pnlView.Height Then
                                 intScoreboardElementLeft = intScoreboardElementLeft + .Width
                                 intScoreboardElementTop = 0
-                                intVisibleElements = intRemainingPixels
+                                intGapPixels = intRemainingPixels
                             Else
                                 intScoreboardElementTop = intScoreboardElementTop + .Height
                             End If
@@ -790,14 +790,14 @@ Public Class frmMain
                             With lblScoreboardTrackerLine(intElement)
                                 .Height = intElementHeight * 0.6 - 3
                                 .Width = intElementWidth - 3
-                                .Font = New Font(.Font.FontFamily, intFontSizeScoreboard, FontStyle.Regular, GraphicsUnit.Pixel)
+                                .Font = New Font(.Font.FontFamily, intFontSizeTrackerLine, FontStyle.Regular, GraphicsUnit.Pixel)
                             End With
 
                             With lblScoreboardJob(intElement)
                                 .Top = intElementHeight * 0.6 - 3
                                 .Height = intElementHeight * 0.4
                                 .Width = intElementWidth - 3
-                                .Font = New Font(.Font.FontFamily, intFontSizeNormal, FontStyle.Regular, GraphicsUnit.Pixel)
+                                .Font = New Font(.Font.FontFamily, intFontSizeJob, FontStyle.Regular, GraphicsUnit.Pixel)
                             End With
 
                             With lblScoreboardIndicator(intElement)
