@@ -519,8 +519,9 @@ Public Class frmMain
                             If lblJob(intElement).Text <> "" And lblJob(intElement).Text <> " " Then
                                 strTempFile = strJobs
                                 If InStr(strTempFile, lblJob(intElement).Tag) Then
-                                    strTempFile = strTempFile.Substring(InStr(strTempFile, lblJob(intElement).Tag) - 1, strTempFile.Length - InStr(strTempFile, lblJob(intElement).Tag) - 1)
-                                    strTempFile = strTempFile & vbTab
+                                    strTempFile = strTempFile.Substring(InStr(strTempFile, lblJob(intElement).Tag) - 1)
+                                    ' The job's record ends at the first CR after the key.
+                                    strTempFile = strTempFile.Substring(0, InStr(strTempFile & vbCr, vbCr) - 1) & vbTab
 
                                     ' The field is looked up as tab, name, " =". The whole "name =
                                     ' value" entry up to the next tab is shown. Values ending in a
@@ -1181,7 +1182,7 @@ Public Class frmMain
             intPosition = InStr(strText, txtJobDetails.Tag)
 
             If intPosition Then
-                strText = strText.Substring(intPosition - 1, strText.Length - intPosition - 1)
+                strText = strText.Substring(intPosition - 1)
                 strText = strText & vbCr
                 ' The record ends at the first CR after the key.
                 strText = strText.Substring(0, InStr(strText, vbCr))

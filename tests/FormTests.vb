@@ -78,7 +78,8 @@ Public Class FormTests
 
   <Fact>
   Public Sub FieldShowsNameAndValueOnEachJob()
-    Dim frm As frmMain = OpenForm(NewRoot())
+    Dim strRoot As String = NewRoot()
+    Dim frm As frmMain = OpenForm(strRoot)
     Dim lblField As Control() = FormArray(frm, "lblField")
     ' Only the first group's fields are offered.
     Assert.Equal({"", "Part", "Quantity"}, frm.cmbField.Items.Cast(Of String)())
@@ -88,6 +89,11 @@ Public Class FormTests
     Assert.True(Pump(Function() lblField(2).Visible, 3))
     Assert.Equal({"Quantity = 500", "Quantity = 120", "Quantity = 80", "Quantity = 900"}, lblField.Take(4).Select(Function(lbl) lbl.Text))
     Assert.False(lblField(4).Visible)
+
+    ' A record without the field shows none, though a later record has it.
+    Dim strFile As String = Path.Combine(strRoot, "AB", "Shared Files", "Processor 1.txt")
+    File.WriteAllText(strFile, File.ReadAllText(strFile).Replace("Quantity = 500" & vbTab, ""))
+    Assert.True(Pump(Function() Not lblField(0).Visible, 3))
     Shut(frm)
   End Sub
 
@@ -107,6 +113,10 @@ Public Class FormTests
 
     Raise(frm.txtJobDetails, "OnClick", EventArgs.Empty)
     Assert.False(frm.pnlJobDetails.Visible)
+
+    ' The last record of the last unit is shown whole.
+    Raise(lblJob(3), "OnClick", EventArgs.Empty)
+    Assert.EndsWith("  Operator = Ray" & vbCr & vbCrLf, frm.txtJobDetails.Text)
     Shut(frm)
   End Sub
 
